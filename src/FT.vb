@@ -16,7 +16,7 @@ Public Class FT
              ByRef lpRect As RECT) As Integer
 
     Public Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" _
-    (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    (ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
     Public Declare Function GetForegroundWindow Lib "user32.dll" _
         Alias "GetForegroundWindow" () As Integer
 
@@ -67,8 +67,8 @@ Public Class FT
         If Ini_Get("VIEW", "SEASON", "System.ini", False) = 0 Then
             SEASON = False
         End If
-        If Ini_Get("VIEW", "SEASON", "System.ini", False) = 0 Then
-            SEASON = False
+        If Ini_Get("VIEW", "NOWSALE", "System.ini", False) = 0 Then
+            NOWSALE = False
         End If
 
         '表示文字列作成
