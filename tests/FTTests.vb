@@ -58,7 +58,6 @@ Public Class FTTests
         Using f As FT = Open(#6/28/2007#, ALLROWS)
             Assert.StartsWith("現在日時 " & Format(Now, "yy/MM/dd HH:mm") & " ： 現在「", f.Label.Text)
             Assert.Equal(4, Split(f.Label.Text, " ： ").Length)
-            f.Close()
         End Using
     End Sub
 
@@ -71,7 +70,6 @@ Public Class FTTests
             Using f As FT = Open(Now.AddMinutes(-c.min), "FULLSCREEN=0 NOWTIME=0 DAYNIGHT=1 SEASON=1 NOWSALE=1")
                 Dim left As TimeSpan = Today.AddDays(1).AddMinutes(1) - Now
                 Assert.Equal(c.text & Format(Fix(left.TotalHours), "00") & "時間" & Format(left.Minutes, "00") & "分", f.Label.Text)
-                f.Close()
             End Using
         Next
     End Sub
@@ -80,11 +78,9 @@ Public Class FTTests
     Public Sub ViewFlagsLeaveRowsOut()
         Using f As FT = Open(#6/28/2007#, "FULLSCREEN=0 NOWTIME=0 DAYNIGHT=1 SEASON=1 NOWSALE=0")
             Assert.Matches("^現在「.」です。昼夜交代まで\d\d分 ： 季節交代まで\d\d時間\d\d分$", f.Label.Text)
-            f.Close()
         End Using
         Using f As FT = Open(#6/28/2007#, "FULLSCREEN=0 NOWTIME=1 DAYNIGHT=0 SEASON=0 NOWSALE=1")
             Assert.Matches("^現在日時 [0-9/: ]+ ： .+セール.*@\d\d時間\d\d分$", f.Label.Text)
-            f.Close()
         End Using
     End Sub
 
@@ -129,7 +125,6 @@ Public Class FTTests
             Dim game As String = GameWindow(f)
             Run("xdotool", "windowkill " & game)
             Assert.EndsWith(vbCrLf & "繁殖：繁殖テスト", f.Label.Text)
-            f.Close()
         End Using
     End Sub
 
@@ -142,7 +137,6 @@ Public Class FTTests
             Assert.Equal({False, False, True}, {f.Visible, f.NotifyIcon.Visible, f.NotifyIcon2.Visible})
             TrayClick(f.NotifyIcon2, MouseButtons.Left)
             Assert.Equal({True, True, False}, {f.Visible, f.NotifyIcon.Visible, f.NotifyIcon2.Visible})
-            f.Close()
         End Using
     End Sub
 
