@@ -244,8 +244,8 @@ Public Class FT
         ' item is checked, which gives a single row.
         cntwidth2 = LenB(strDisp) - cntwidth1
 
-        ' Rewrites the label only when the minute differs from the previous call.
-        If dteChangeTime.Minute <> dtl.Minute Then
+        ' Rewrites the label when the minute differs from the previous call or the text has changed.
+        If dteChangeTime.Minute <> dtl.Minute Or Label.Text <> strDisp Then
             textrefresh(strDisp)
         End If
 
