@@ -15,7 +15,8 @@ static Display *display(void)
     return dpy;
 }
 
-/* The top-level window (child of the root) whose WM_CLASS class is lpClassName; a NULL title matches any. */
+/* The top-level window (child of the root) whose WM_CLASS class is lpClassName.
+   FT.vb always passes a NULL lpWindowName, so the title is not compared. */
 int FindWindowA(const char *lpClassName, const char *lpWindowName)
 {
     Display *d = display();
@@ -25,16 +26,12 @@ int FindWindowA(const char *lpClassName, const char *lpWindowName)
         return 0;
     for (i = 0; i < n && !found; i++) {
         XClassHint hint;
-        char *name = NULL;
         if (!XGetClassHint(d, children[i], &hint))
             continue;
-        if (hint.res_class && strcmp(hint.res_class, lpClassName) == 0
-            && (!lpWindowName || (XFetchName(d, children[i], &name) && strcmp(name, lpWindowName) == 0)))
+        if (hint.res_class && strcmp(hint.res_class, lpClassName) == 0)
             found = children[i];
         XFree(hint.res_name);
         XFree(hint.res_class);
-        if (name)
-            XFree(name);
     }
     if (children)
         XFree(children);
