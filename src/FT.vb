@@ -36,7 +36,7 @@ Public Class FT
     Private dteChangeTime As Date
 
     Private mehide As Boolean = False
-    Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Starts off screen until windowset finds the game window and places the form.
         Me.Top = -500
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.None
