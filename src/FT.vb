@@ -71,14 +71,12 @@ Public Class FT
             NOWSALE = False
         End If
 
-        '表示文字列作成
-        Dim gstr As String = timecalc()
-        '表示文字列を書き込み
-        textrefresh(gstr)
+        '表示文字列を作成して書き込み
+        textrefresh(timecalc())
     End Sub
     Private Sub Timer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer.Tick
         '表示文字列作成
-        Dim gstr As String = timecalc()
+        timecalc()
     End Sub
 
     Private Sub windowset()
