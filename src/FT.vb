@@ -134,7 +134,6 @@ Public Class FT
         Dim dtl As Date = Now     '現在時刻
         Dim dto As Date = STARTDATE   '開始時刻
 
-        Dim str_sec As String       '現在時刻－開始時刻 秒単位
         Dim str_min As String       '現在時刻－開始時刻 分単位
         Dim str_day As String       '現在時刻－開始時刻 日単位
         Dim str_min_ampm As String  '分単位の分秒＋AM/PM
@@ -146,7 +145,6 @@ Public Class FT
         Dim SALENEXTMIN As String   'デイリーセールまでの分
 
 
-        str_sec = DateDiff(DateInterval.Second, dto, dtl)           '秒を取得
         str_min = DateDiff(DateInterval.Minute, dto, dtl)           '分を取得
         str_day = DateDiff(DateInterval.Day, dto, dtl)              '日を取得
 
