@@ -26,9 +26,9 @@ Partial Class FT
         Me.ContextMenu = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.終了ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
-        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem3 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.繁殖料理ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.温暖料理ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.寒冷料理ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.TimerW = New System.Windows.Forms.Timer(Me.components)
         Me.NotifyIcon2 = New System.Windows.Forms.NotifyIcon(Me.components)
         Me.Label = New System.Windows.Forms.Label()
@@ -49,7 +49,7 @@ Partial Class FT
         '
         'ContextMenu
         '
-        Me.ContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.終了ToolStripMenuItem, Me.ToolStripSeparator1, Me.ToolStripMenuItem1, Me.ToolStripMenuItem2, Me.ToolStripMenuItem3})
+        Me.ContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.終了ToolStripMenuItem, Me.ToolStripSeparator1, Me.繁殖料理ToolStripMenuItem, Me.温暖料理ToolStripMenuItem, Me.寒冷料理ToolStripMenuItem})
         Me.ContextMenu.Name = "ContextMenu"
         Me.ContextMenu.Size = New System.Drawing.Size(119, 98)
         '
@@ -64,23 +64,23 @@ Partial Class FT
         Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
         Me.ToolStripSeparator1.Size = New System.Drawing.Size(115, 6)
         '
-        'ToolStripMenuItem1
+        '繁殖料理ToolStripMenuItem
         '
-        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
-        Me.ToolStripMenuItem1.Size = New System.Drawing.Size(118, 22)
-        Me.ToolStripMenuItem1.Text = "繁殖料理"
+        Me.繁殖料理ToolStripMenuItem.Name = "繁殖料理ToolStripMenuItem"
+        Me.繁殖料理ToolStripMenuItem.Size = New System.Drawing.Size(118, 22)
+        Me.繁殖料理ToolStripMenuItem.Text = "繁殖料理"
         '
-        'ToolStripMenuItem2
+        '温暖料理ToolStripMenuItem
         '
-        Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
-        Me.ToolStripMenuItem2.Size = New System.Drawing.Size(118, 22)
-        Me.ToolStripMenuItem2.Text = "温暖料理"
+        Me.温暖料理ToolStripMenuItem.Name = "温暖料理ToolStripMenuItem"
+        Me.温暖料理ToolStripMenuItem.Size = New System.Drawing.Size(118, 22)
+        Me.温暖料理ToolStripMenuItem.Text = "温暖料理"
         '
-        'ToolStripMenuItem3
+        '寒冷料理ToolStripMenuItem
         '
-        Me.ToolStripMenuItem3.Name = "ToolStripMenuItem3"
-        Me.ToolStripMenuItem3.Size = New System.Drawing.Size(118, 22)
-        Me.ToolStripMenuItem3.Text = "寒冷料理"
+        Me.寒冷料理ToolStripMenuItem.Name = "寒冷料理ToolStripMenuItem"
+        Me.寒冷料理ToolStripMenuItem.Size = New System.Drawing.Size(118, 22)
+        Me.寒冷料理ToolStripMenuItem.Text = "寒冷料理"
         '
         'TimerW
         '
@@ -129,9 +129,9 @@ Partial Class FT
     Friend WithEvents ContextMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents 終了ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 繁殖料理ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 温暖料理ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 寒冷料理ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents NotifyIcon2 As System.Windows.Forms.NotifyIcon
     Friend WithEvents Label As System.Windows.Forms.Label
 

@@ -220,17 +220,17 @@ Public Class FT
         ' Display size of the first row, taken before any recipe row is added.
         cntwidth1 = LenB(strDisp)
 
-        If ToolStripMenuItem1.Checked Then
+        If 繁殖料理ToolStripMenuItem.Checked Then
             If data_update Then
                 strDisp &= vbCrLf
             End If
             strDisp &= "繁殖：" & HANSYOKU
-        ElseIf ToolStripMenuItem2.Checked Then
+        ElseIf 温暖料理ToolStripMenuItem.Checked Then
             If data_update Then
                 strDisp &= vbCrLf
             End If
             strDisp &= "温暖：" & ONDAN
-        ElseIf ToolStripMenuItem3.Checked Then
+        ElseIf 寒冷料理ToolStripMenuItem.Checked Then
             If data_update Then
                 strDisp &= vbCrLf
             End If
@@ -307,38 +307,38 @@ Public Class FT
     End Sub
 
 
-    Private Sub ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.Click
+    Private Sub 繁殖料理ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 繁殖料理ToolStripMenuItem.Click
         ' The three recipe items behave like radio buttons, except that clicking the checked one
         ' clears it and leaves none selected.
-        If ToolStripMenuItem1.Checked Then
-            ToolStripMenuItem1.Checked = False
+        If 繁殖料理ToolStripMenuItem.Checked Then
+            繁殖料理ToolStripMenuItem.Checked = False
         Else
-            ToolStripMenuItem1.Checked = True
-            ToolStripMenuItem2.Checked = False
-            ToolStripMenuItem3.Checked = False
+            繁殖料理ToolStripMenuItem.Checked = True
+            温暖料理ToolStripMenuItem.Checked = False
+            寒冷料理ToolStripMenuItem.Checked = False
         End If
         ' Reopens the menu so another choice can be made straight away.
         ContextMenu.Show()
     End Sub
 
-    Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
-        If ToolStripMenuItem2.Checked Then
-            ToolStripMenuItem2.Checked = False
+    Private Sub 温暖料理ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 温暖料理ToolStripMenuItem.Click
+        If 温暖料理ToolStripMenuItem.Checked Then
+            温暖料理ToolStripMenuItem.Checked = False
         Else
-            ToolStripMenuItem1.Checked = False
-            ToolStripMenuItem2.Checked = True
-            ToolStripMenuItem3.Checked = False
+            繁殖料理ToolStripMenuItem.Checked = False
+            温暖料理ToolStripMenuItem.Checked = True
+            寒冷料理ToolStripMenuItem.Checked = False
         End If
         ContextMenu.Show()
     End Sub
 
-    Private Sub ToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem3.Click
-        If ToolStripMenuItem3.Checked Then
-            ToolStripMenuItem3.Checked = False
+    Private Sub 寒冷料理ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 寒冷料理ToolStripMenuItem.Click
+        If 寒冷料理ToolStripMenuItem.Checked Then
+            寒冷料理ToolStripMenuItem.Checked = False
         Else
-            ToolStripMenuItem1.Checked = False
-            ToolStripMenuItem2.Checked = False
-            ToolStripMenuItem3.Checked = True
+            繁殖料理ToolStripMenuItem.Checked = False
+            温暖料理ToolStripMenuItem.Checked = False
+            寒冷料理ToolStripMenuItem.Checked = True
         End If
         ContextMenu.Show()
     End Sub

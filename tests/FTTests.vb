@@ -95,7 +95,7 @@ Public Class FTTests
             Assert.Equal({100, 50, 140, 12}, {full.Left, full.Top, full.Width, full.Height})
 
             '料理の二段目(改行と「温暖：温暖料理のテストです」の28桁)があれば24の高さ
-            windowed.ToolStripMenuItem2.PerformClick()
+            windowed.温暖料理ToolStripMenuItem.PerformClick()
             Pump(1.2)
             Assert.Equal({171, 24}, {windowed.Width, windowed.Height})
 
@@ -113,15 +113,15 @@ Public Class FTTests
     <Fact>
     Public Sub RecipeItemsActLikeRadioButtons()
         Using f As FT = Open(#6/28/2007#, ALLROWS)
-            Dim items = {f.ToolStripMenuItem1, f.ToolStripMenuItem2, f.ToolStripMenuItem3}
-            f.ToolStripMenuItem1.PerformClick()
-            f.ToolStripMenuItem3.PerformClick()
+            Dim items = {f.繁殖料理ToolStripMenuItem, f.温暖料理ToolStripMenuItem, f.寒冷料理ToolStripMenuItem}
+            f.繁殖料理ToolStripMenuItem.PerformClick()
+            f.寒冷料理ToolStripMenuItem.PerformClick()
             Assert.Equal({False, False, True}, items.Select(Function(i) i.Checked))
-            f.ToolStripMenuItem3.PerformClick()
+            f.寒冷料理ToolStripMenuItem.PerformClick()
             Assert.Equal({False, False, False}, items.Select(Function(i) i.Checked))
 
             '選んだ料理はゲームが前面に来たときに二段目に出る
-            f.ToolStripMenuItem1.PerformClick()
+            f.繁殖料理ToolStripMenuItem.PerformClick()
             Dim game As String = GameWindow(f)
             Run("xdotool", "windowkill " & game)
             Assert.EndsWith(vbCrLf & "繁殖：繁殖テスト", f.Label.Text)
