@@ -129,7 +129,7 @@ Public Class FT
 
 
     Private Function timecalc() As String
-        Dim data_update As Integer = 0  '表示するデータ
+        Dim data_count As Integer = 0  '表示するデータ
 
         Dim dtl As Date = Now     '現在時刻
         Dim dto As Date = STARTDATE   '開始時刻
@@ -171,10 +171,10 @@ Public Class FT
 
         If NOWTIME Then
             strDisp &= "現在日時 " & Format(Now, "yy/MM/dd HH:mm")
-            data_update += 1
+            data_count += 1
         End If
         If DAYNIGHT Then
-            If data_update Then
+            If data_count Then
                 strDisp &= " ： "
             End If
             If str_min_ampm < 50 Then
@@ -182,17 +182,17 @@ Public Class FT
             Else
                 strDisp &= "現在「夜」です。昼夜交代まで" & Format(100 - str_min_ampm, "00") & "分"
             End If
-            data_update += 1
+            data_count += 1
         End If
         If SEASON Then
-            If data_update Then
+            If data_count Then
                 strDisp &= " ： "
             End If
             strDisp &= "季節交代まで" & Format(Math.Floor((1500 - str_min_season) / 60), "00") & "時間" & Format((1500 - str_min_season) Mod 60, "00") & "分"
-            data_update += 1
+            data_count += 1
         End If
         If NOWSALE Then
-            If data_update Then
+            If data_count Then
                 strDisp &= " ： "
             End If
             Select Case str_salestate
@@ -214,24 +214,24 @@ Public Class FT
                     strDisp &= "明日は半額セール"
             End Select
             strDisp &= "@" & Format(CInt(SALENEXTHOUR), "00") & "時間" & Format(CInt(SALENEXTMIN), "00") & "分"
-            data_update += 1
+            data_count += 1
         End If
 
         ' Display size of the first row, taken before any recipe row is added.
         cntwidth1 = LenB(strDisp)
 
         If 繁殖料理ToolStripMenuItem.Checked Then
-            If data_update Then
+            If data_count Then
                 strDisp &= vbCrLf
             End If
             strDisp &= "繁殖：" & HANSYOKU
         ElseIf 温暖料理ToolStripMenuItem.Checked Then
-            If data_update Then
+            If data_count Then
                 strDisp &= vbCrLf
             End If
             strDisp &= "温暖：" & ONDAN
         ElseIf 寒冷料理ToolStripMenuItem.Checked Then
-            If data_update Then
+            If data_count Then
                 strDisp &= vbCrLf
             End If
             strDisp &= "寒冷：" & KANREI
@@ -246,7 +246,7 @@ Public Class FT
         End If
 
         If (FindWindow(MHFCLASS, Nothing) And (FindWindow(MHFCLASS, Nothing) = GetForegroundWindow)) Then
-            If data_update = 0 Then '表示するデータ数
+            If data_count = 0 Then '表示するデータ数
                 Me.Width = 0
             Else
                 If cntwidth2 = 0 Then '一段表示
