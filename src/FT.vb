@@ -140,7 +140,7 @@ Public Class FT
         Dim str_min_season As String    '分単位の季節分＋季節内部共通
         Dim str_salestate As String    'セールの状態
 
-        Dim strtime As Date         '次の日付
+        Dim dteSaleTime As Date     '次の日付
         Dim SALENEXTHOUR As String  'デイリーセールまでの時間
         Dim SALENEXTMIN As String   'デイリーセールまでの分
 
@@ -159,10 +159,10 @@ Public Class FT
         str_salestate = str_day Mod 8                       'デイリーセールの状態を取得
 
         ' The sale countdown targets 00:01 tomorrow.
-        strtime = Today.AddDays(1).AddMinutes(1)            'デイリーセールの日付を取得
-        SALENEXTHOUR = DateDiff(DateInterval.Hour, dtl, strtime)          'デイリーセールまでの時間を取得
+        dteSaleTime = Today.AddDays(1).AddMinutes(1)            'デイリーセールの日付を取得
+        SALENEXTHOUR = DateDiff(DateInterval.Hour, dtl, dteSaleTime)          'デイリーセールまでの時間を取得
         ' Only the minutes past the whole hours are kept.
-        SALENEXTMIN = DateDiff(DateInterval.Minute, dtl, strtime) Mod 60   'デイリーセールまでの時間を取得
+        SALENEXTMIN = DateDiff(DateInterval.Minute, dtl, dteSaleTime) Mod 60   'デイリーセールまでの時間を取得
 
         '表示文字の生成
         Dim strDisp As String = ""
