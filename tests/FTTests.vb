@@ -120,10 +120,9 @@ Public Class FTTests
             f.寒冷料理ToolStripMenuItem.PerformClick()
             Assert.Equal({False, False, False}, items.Select(Function(i) i.Checked))
 
-            '選んだ料理はゲームが前面に来たときに二段目に出る
+            '選んだ料理は次のTimerで二段目に出る
             f.繁殖料理ToolStripMenuItem.PerformClick()
-            Dim game As String = GameWindow(f)
-            Run("xdotool", "windowkill " & game)
+            Pump(1.2)
             Assert.EndsWith(vbCrLf & "繁殖：繁殖テスト", f.Label.Text)
         End Using
     End Sub
